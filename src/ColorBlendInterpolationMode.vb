@@ -1,0 +1,6 @@
+''' <summary>
+''' The mode that ctlColorBlend.cbMode holds.
+''' </summary>
+Public Enum ColorBlendInterpolationMode
+    Linear
+End Enum
