@@ -55,7 +55,9 @@ Public Class ctlColorBlend
 
         'if no points.... 
         If _points.Count = 0 Then
-            ' Adds a point to the list itself, so the default stays after the first paint.
+            ' Adds a plain red blend from 0 to 1 to the list itself, so the default stays after
+            ' the first paint.
+            addPoint(0, Color.FromArgb(255, 0, 0), True)
             addPoint(1, Color.FromArgb(255, 0, 0), True)
         End If
 
