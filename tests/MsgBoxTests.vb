@@ -35,8 +35,12 @@ Public Class MsgBoxTests
         Process.Start("xdotool", args).WaitForExit()
     End Sub
 
+    Private Shared Function VisibleButtons(box As Form) As Control()
+        Return (From n In {"btnFirst", "btnSecond", "btnThird"} Select b = Find(box, n) Where b.Visible).ToArray()
+    End Function
+
     Private Shared Function Captions(box As Form) As String
-        Return String.Join("|", From n In {"btnFirst", "btnSecond", "btnThird"} Where Find(box, n).Visible Select Find(box, n).Text)
+        Return String.Join("|", From b In VisibleButtons(box) Select b.Text)
     End Function
 
     <Theory>
@@ -67,7 +71,7 @@ Public Class MsgBoxTests
         WithBox(Function() MsgBox.Show("Procedo?", "Prova", buttons, MsgBox.Icon.None, nomeTasti),
                 Sub(box)
                     seen = Captions(box)
-                    For Each b As Control In From n In {"btnFirst", "btnSecond", "btnThird"} Select c = Find(box, n) Where c.Visible
+                    For Each b In VisibleButtons(box)
                         If b.Width < Math.Max(80, TextRenderer.MeasureText(b.Text, b.Font).Width) Then narrow.Add(b.Text)
                     Next
                     Click(box, "btnFirst")
