@@ -47,7 +47,7 @@ Public Class ExtCombo
             Dim newValue As String = If(Value Is Nothing, String.Empty, Convert.ToString(Value))
 
             If Not String.Equals(currentValue, newValue, StringComparison.OrdinalIgnoreCase) Then
-                If ValueMember IsNot Nothing Then
+                If Not String.IsNullOrEmpty(ValueMember) Then
                     If Value IsNot Nothing AndAlso Not String.IsNullOrEmpty(Convert.ToString(Value)) Then
                         ' Takes the first item whose value member matches, ignoring case; with no
                         ' match the selection becomes Nothing.
@@ -124,7 +124,9 @@ Public Class ExtCombo
         evt.Graphics.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
         If evt.Bounds.Top = 3 Then
             'drawitem needs to fill at least the top and bottom of the control on the first item...for some reason, the area becomes a none-drawing vortex. 
-            evt.Graphics.FillRectangle(New SolidBrush(obj.BackColor), drBounds)
+            Using backBrush As New SolidBrush(obj.BackColor)
+                evt.Graphics.FillRectangle(backBrush, drBounds)
+            End Using
         Else
             Dim clBack As Color
             If Not obj.Enabled Then
@@ -138,7 +140,9 @@ Public Class ExtCombo
                     clBack = SystemColors.Window
                 End If
             End If
-            evt.Graphics.FillRectangle(New SolidBrush(clBack), drBounds)
+            Using backBrush As New SolidBrush(clBack)
+                evt.Graphics.FillRectangle(backBrush, drBounds)
+            End Using
         End If
 
         ' Guards Items(idx), which would be out of range on an empty list.
@@ -150,7 +154,9 @@ Public Class ExtCombo
             Else
                 itemText = Items(idx).ToString()
             End If
-            evt.Graphics.DrawString(itemText, evt.Font, New SolidBrush(clFore), evt.Bounds, StringFormat.GenericDefault)
+            Using foreBrush As New SolidBrush(clFore)
+                evt.Graphics.DrawString(itemText, evt.Font, foreBrush, evt.Bounds, StringFormat.GenericDefault)
+            End Using
         End If
         evt.DrawFocusRectangle()
     End Sub
@@ -201,6 +207,7 @@ Public Class ExtCombo
             Dim w As Integer = CInt(g.MeasureString(Me._items(i).value, Me.Font).Width + ddpad)
             If (w > maxwidth) Then maxwidth = w
         Next
+        g.Dispose()
         Me.DropDownWidth = maxwidth
         MyBase.OnDropDown(e)
     End Sub

@@ -80,6 +80,7 @@ Public Class ctlColorBlend
         ' The brush is laid out in control coordinates, so a partial repaint of the clip area
         ' still lines up with the full gradient.
         g.FillRectangle(cBrush, e.ClipRectangle)
+        cBrush.Dispose()
 
         ' Width-1 and Height-1 keep the border inside the client area.
         g.DrawRectangle(Pens.Black, 0, 0, Me.Width - 1, Me.Height - 1)

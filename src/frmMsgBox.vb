@@ -11,7 +11,7 @@ Friend Class frmMsgBox
     Private idx As Integer = 0
     ''' <summary>
     ''' Whole-number scale: 120 DPI gives 1.25, stored as 1; 144 DPI gives 1.5, stored as 2. Every
-    ''' size below is multiplied by this rounded value.
+    ''' designed size below is multiplied by this rounded value; the screen-based height cap is not.
     ''' </summary>
     Private dpiFactor As Integer
 
@@ -282,6 +282,8 @@ Friend Class frmMsgBox
             TimerChiusura.Interval = secondsBeforeCloseMsgbox
             TimerChiusura.Enabled = True
             TimerContatore.Enabled = True
+            btnFirst.Tag = btnFirst.Text
+            btnSecond.Tag = btnSecond.Text
             aggiornaTasti()
         End If
         Select Case _defaultButton
@@ -295,10 +297,10 @@ Friend Class frmMsgBox
     End Sub
 
     Private Sub aggiornaTasti()
-        ' "/" yields a Double, so 2500 shows "2.5", then "1.5". The first two labels are
-        ' overwritten whatever the button set, including custom names.
-        btnFirst.Text = "OK (" & secondsBeforeCloseMsgbox / 1000 - idx & ")"
-        btnSecond.Text = "Sì (" & secondsBeforeCloseMsgbox / 1000 - idx & ")"
+        ' "/" yields a Double, so 2500 shows "2.5", then "1.5". The first two labels keep their own
+        ' text, kept in Tag when the countdown starts, including custom names.
+        btnFirst.Text = btnFirst.Tag & " (" & secondsBeforeCloseMsgbox / 1000 - idx & ")"
+        btnSecond.Text = btnSecond.Tag & " (" & secondsBeforeCloseMsgbox / 1000 - idx & ")"
     End Sub
 
     Private Sub TimerChiusura_Tick(sender As Object, e As EventArgs) Handles TimerChiusura.Tick
@@ -360,7 +362,7 @@ Friend Class frmMsgBox
             If calculatedHeight < maxMsgBoxHeight Then
                 Me.ClientSize = New Size(Me.ClientSize.Width, calculatedHeight)
             Else
-                Me.Height = maxMsgBoxHeight * dpiFactor
+                Me.Height = maxMsgBoxHeight
                 htmlText.ScrollBarsEnabled = True
                 Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
             End If

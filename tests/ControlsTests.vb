@@ -32,23 +32,27 @@ Public Class ControlsTests
     End Sub
 
     ' Mono's CurrencyManager pulls a bound combo back to its first row when SelectedIndex becomes
-    ' -1, so the clearing style is shown with plain items; the match works on both.
-    <Theory>
-    <InlineData(ComboBoxStyle.DropDownList, True, 0)>
-    <InlineData(ComboBoxStyle.DropDown, False, -1)>
-    Public Sub SettingSelectedValuePicksTheKeyIgnoringCaseAndEmptyByStyle(style As ComboBoxStyle, bound As Boolean, emptyIndex As Integer)
-        Dim c As New ExtCombo With {.DropDownStyle = style}
+    ' -1, so the clearing in the other styles can't be seen here.
+    <Fact>
+    Public Sub SettingSelectedValuePicksTheKeyIgnoringCaseAndEmptyPicksTheFirstEntry()
+        Dim c As New ExtCombo With {.DropDownStyle = ComboBoxStyle.DropDownList}
         Using Host(c)
-            If bound Then
-                c.addItem("it", "Italiano")
-                c.addItem("en", "English")
-            Else
-                c.Items.AddRange({"it", "en"})
-            End If
+            c.addItem("it", "Italiano")
+            c.addItem("en", "English")
             c.SelectedValue = "EN"
             Assert.Equal(1, c.SelectedIndex)
             c.SelectedValue = ""
-            Assert.Equal(emptyIndex, c.SelectedIndex)
+            Assert.Equal(0, c.SelectedIndex)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithoutAValueMemberAnEditableComboTakesTheValueAsText()
+        Dim c As New ExtCombo
+        Using Host(c)
+            c.Items.AddRange({"it", "en"})
+            c.SelectedValue = "Nuovo"
+            Assert.Equal("Nuovo", c.Text)
         End Using
     End Sub
 

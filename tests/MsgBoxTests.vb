@@ -83,11 +83,11 @@ Public Class MsgBoxTests
     <Fact>
     Public Sub TheBoxClosesByItselfWithTheFirstAnswerCountingDown()
         Dim seen As New HashSet(Of String)
-        Dim result = WithBox(Function() MsgBox.Show("Chiudo da solo", "Prova", MessageBoxButtons.YesNo, MsgBox.Icon.None, "", 2000),
-                             Sub(box) seen.Add(Find(box, "btnFirst").Text & " " & Find(box, "btnSecond").Text))
-        Assert.Equal(DialogResult.Yes, result)
-        Assert.Contains("OK (2) Sì (2)", seen)
-        Assert.Contains("OK (1) Sì (1)", seen)
+        Dim result = WithBox(Function() MsgBox.Show("Chiudo da solo", "Prova", MessageBoxButtons.OKCancel, MsgBox.Icon.None, "", 2000),
+                             Sub(box) seen.Add(Captions(box)))
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Contains("Ok (2)|Annulla (2)", seen)
+        Assert.Contains("Ok (1)|Annulla (1)", seen)
     End Sub
 
     <Theory>
