@@ -56,17 +56,17 @@ Public Class MsgBox
         ' and waits for the user's answer. With no open forms, the box is shown on the calling
         ' thread.
         If Application.OpenForms.Count > 0 Then
-            Dim mainWnf As Form = Application.OpenForms(0)
-            If mainWnf.InvokeRequired Then
+            Dim mainForm As Form = Application.OpenForms(0)
+            If mainForm.InvokeRequired Then
                 Dim ob As New ShowDelegate(AddressOf finalShow)
-                Return mainWnf.Invoke(ob, text, caption, button, icon, defaultButton, width, nomeTasti, secondsBeforeCloseMsgbox)
+                Return mainForm.Invoke(ob, text, caption, button, icon, defaultButton, width, nomeTasti, secondsBeforeCloseMsgbox)
             End If
         End If
 
 
         ' Positive icon values go to MessageBeep unchanged, including the custom ones from
         ' 1024 up. Zero or negative values beep with type 0.
-        If icon <> 0 And icon > 0 Then
+        If icon > 0 Then
             MessageBeep(CUInt(icon))
         Else
             MessageBeep(0)
