@@ -8,7 +8,7 @@ Friend Class frmMsgBox
     Private _buttons As MessageBoxButtons
     Private _defaultButton As MessageBoxDefaultButton
     Public secondsBeforeCloseMsgbox As Integer = 0
-    Private idx As Integer = 0
+    Private secondsElapsed As Integer = 0
     ''' <summary>
     ''' Whole-number scale: 120 DPI gives 1.25, stored as 1; 144 DPI gives 1.5, stored as 2. Every
     ''' designed size below is multiplied by this rounded value; the screen-based height cap is not.
@@ -135,12 +135,11 @@ Friend Class frmMsgBox
         htmlText.DocumentText = sb.ToString
 
         ' This collapsed copy is used only for debug output.
-        Dim pattern As String
-        pattern = sb.ToString()
-        pattern = pattern.Replace(vbCrLf, "")
-        pattern = pattern.Replace(vbTab, " ")
-        pattern = Regex.Replace(pattern, " {2,}", " ")
-        Debug.Print(pattern)
+        Dim collapsedHtml As String = sb.ToString()
+        collapsedHtml = collapsedHtml.Replace(vbCrLf, "")
+        collapsedHtml = collapsedHtml.Replace(vbTab, " ")
+        collapsedHtml = Regex.Replace(collapsedHtml, " {2,}", " ")
+        Debug.Print(collapsedHtml)
 
         ' Maps the alias values onto the names the icon resources use.
         Select Case icon
@@ -173,7 +172,7 @@ Friend Class frmMsgBox
 
         ' An empty string splits into one empty entry. A single name with no "|" also gives only
         ' one entry, which getButtonName ignores.
-        Dim st() As String = nomeTasti.Split("|"c)
+        Dim buttonNames() As String = nomeTasti.Split("|"c)
 
         Select Case buttons
             Case MessageBoxButtons.AbortRetryIgnore
@@ -200,8 +199,8 @@ Friend Class frmMsgBox
 
             Case MessageBoxButtons.YesNo
 
-                btnFirst.Text = getButtonName(st, 0, "Si")
-                btnSecond.Text = getButtonName(st, 1, "No")
+                btnFirst.Text = getButtonName(buttonNames, 0, "Si")
+                btnSecond.Text = getButtonName(buttonNames, 1, "No")
                 btnFirst.Visible = True
                 btnSecond.Visible = True
                 Using g As Graphics = btnSecond.CreateGraphics
@@ -221,9 +220,9 @@ Friend Class frmMsgBox
                 End Using
 
             Case MessageBoxButtons.YesNoCancel
-                btnFirst.Text = getButtonName(st, 0, "Si")
-                btnSecond.Text = getButtonName(st, 1, "No")
-                btnThird.Text = getButtonName(st, 2, "Annulla")
+                btnFirst.Text = getButtonName(buttonNames, 0, "Si")
+                btnSecond.Text = getButtonName(buttonNames, 1, "No")
+                btnThird.Text = getButtonName(buttonNames, 2, "Annulla")
                 btnFirst.Visible = True
                 btnSecond.Visible = True
                 btnThird.Visible = True
@@ -299,8 +298,8 @@ Friend Class frmMsgBox
     Private Sub aggiornaTasti()
         ' "/" yields a Double, so 2500 shows "2.5", then "1.5". The first two labels keep their own
         ' text, kept in Tag when the countdown starts, including custom names.
-        btnFirst.Text = btnFirst.Tag & " (" & secondsBeforeCloseMsgbox / 1000 - idx & ")"
-        btnSecond.Text = btnSecond.Tag & " (" & secondsBeforeCloseMsgbox / 1000 - idx & ")"
+        btnFirst.Text = btnFirst.Tag & " (" & secondsBeforeCloseMsgbox / 1000 - secondsElapsed & ")"
+        btnSecond.Text = btnSecond.Tag & " (" & secondsBeforeCloseMsgbox / 1000 - secondsElapsed & ")"
     End Sub
 
     Private Sub TimerChiusura_Tick(sender As Object, e As EventArgs) Handles TimerChiusura.Tick
@@ -320,7 +319,7 @@ Friend Class frmMsgBox
     End Sub
 
     Private Sub TimerContatore_Tick(sender As Object, e As EventArgs) Handles TimerContatore.Tick
-        idx += 1
+        secondsElapsed += 1
         aggiornaTasti()
     End Sub
 
@@ -339,14 +338,14 @@ Friend Class frmMsgBox
         Dim HTMLDoc As mshtml.IHTMLDocument2 = DirectCast(htmlText.Document.DomDocument, IHTMLDocument2)
         Dim HTMLDocument3 As mshtml.IHTMLDocument3 = DirectCast(htmlText.Document.DomDocument, IHTMLDocument3)
 
-        Dim width1 As IHTMLElement2 = HTMLDoc.body
-        Dim width2 As IHTMLElement2 = HTMLDocument3.documentElement
+        Dim bodyElement As IHTMLElement2 = HTMLDoc.body
+        Dim rootElement As IHTMLElement2 = HTMLDocument3.documentElement
 
 
         ' Body and root element may each hold the real content size, so the larger of the two is
         ' taken.
-        Dim msgBoxWidth As Int32 = Math.Max(width1.scrollWidth, width2.scrollWidth)
-        Dim msgBoxHeight As Int32 = Math.Max(width2.scrollHeight, width1.scrollHeight)
+        Dim msgBoxWidth As Int32 = Math.Max(bodyElement.scrollWidth, rootElement.scrollWidth)
+        Dim msgBoxHeight As Int32 = Math.Max(rootElement.scrollHeight, bodyElement.scrollHeight)
         If msgBoxHeight < 90 Then
             msgBoxHeight = 90
         End If
