@@ -67,8 +67,7 @@ Public Class ExtCombo
             End If
             ' Raised even when the value did not change, unless events are switched off.
             If _eventsEnabled Then
-                Dim e As New EventArgs
-                MyBase.OnSelectedValueChanged(e)
+                MyBase.OnSelectedValueChanged(New EventArgs)
             End If
             Me.Refresh()
         End Set
